@@ -1,0 +1,70 @@
+Imports System.Windows.Forms
+Imports System.Reflection
+
+
+Namespace PrintPreview
+Partial Public Class PrintPreview
+    Inherits Windows.Forms.PrintPreviewDialog
+    ' Attributes to use toolstrip and page counter
+    Private btnPrint As ToolStripButton
+    Private nudPageCounter As NumericUpDown
+
+    '*****************************************************************
+    Public Sub New()
+        ' Use reflection to gain access to the following privates
+        ' fields on the dialog...
+
+        ' Toostrip that contains buttons like print , zoom, etc...
+        Dim fieldToolStripInfo As FieldInfo
+        Dim fieldtoolStrip1 As FieldInfo
+
+        Dim t As Type = GetType(PrintPreviewDialog)
+        ' The field is private to PrintPreviewDialog; if it is not found, GetField returns Nothing
+        ' and the next line throws.
+        fieldToolStripInfo = t.GetField("toolStrip1", BindingFlags.Instance Or BindingFlags.NonPublic)
+
+        ' ToolStrip that contains button like next page, previews page, etc...
+        Dim toolStrip As ToolStrip = CType(fieldToolStripInfo.GetValue(Me), ToolStrip)
+
+        ' Gain access to the built-in print button from the toolstrip
+        Dim btnOldPrint As ToolStripButton = CType(toolStrip.Items(0), ToolStripButton)
+
+        ' The built-in button prints at once; hiding it leaves only the button that asks first.
+        btnOldPrint.Visible = False
+
+        ' Create a new print button
+        btnPrint = New ToolStripButton
+        ' Inserted at index 0, it takes the hidden button's place, so Items(0) then refers to it.
+        btnPrint.ToolTipText = btnOldPrint.ToolTipText
+
+        btnPrint.ImageIndex = 0
+
+        ' Insert the button on the toolstrip
+        toolStrip.Items.Insert(0, btnPrint)
+
+        ' Add the event handler to the the new print button
+        AddHandler CType(toolStrip.Items(0), ToolStripButton).Click, AddressOf PrintPreview_Click
+
+        ' Gain access to page counter, so you can update it
+        fieldtoolStrip1 = t.GetField("pageCounter", System.Reflection.BindingFlags.NonPublic Or _
+        System.Reflection.BindingFlags.Instance)
+        ' Kept so the displayed page number can be updated.
+        nudPageCounter = CType(fieldtoolStrip1.GetValue(Me), NumericUpDown)
+    End Sub
+
+    Public Sub PrintPreview_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim PrintDialog1 As New PrintDialog
+
+        PrintDialog1.AllowCurrentPage = True
+        PrintDialog1.AllowSelection = True
+        PrintDialog1.AllowSomePages = True
+        PrintDialog1.ShowNetwork = True
+
+        If PrintDialog1.ShowDialog() = DialogResult.OK Then
+            ' Document must already be set or this throws; Cancel prints nothing.
+            Document.PrinterSettings = PrintDialog1.PrinterSettings
+            Document.Print()
+        End If
+    End Sub
+End Class
+End Namespace
