@@ -51,6 +51,40 @@ Public Class Form1
         AddHandler Button7.Click, AddressOf Button7_Click
     End Sub
 
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' The commune base is communes.accdb in the working folder.
+        listecom = New ListeCommune
+        listecom.ToutesLesCommunes("communes")
+        ComboBox1.DataSource = listecom.BindingCommune
+        ComboBox1.DisplayMember = "Nom"
+        MyMatrix = New Matrix
+        facteurechelle = 2
+    End Sub
+
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If ListePage Is Nothing OrElse Position <= 0 Then Exit Sub
+        AffichePage(Position - 1)
+    End Sub
+
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If ListePage Is Nothing OrElse Position >= ListePage.Count - 1 Then Exit Sub
+        AffichePage(Position + 1)
+    End Sub
+
+    ''' <summary>
+    ''' Loads the bitmap of page N and shows it as Button3 shows the first page.
+    ''' </summary>
+    Private Sub AffichePage(ByVal N As Integer)
+        Position = N
+        ListePage.Item(Position).Im = New Bitmap(ListePage.Item(Position).NomFichier)
+        rectim.Width = ListePage.Item(Position).Im.Width
+        rectim.Height = ListePage.Item(Position).Im.Height
+        VScrollBar1.Maximum = rectim.Height + 10
+        HScrollBar1.Maximum = rectim.Width + 10
+        InitGraph()
+        PictureBox1.Refresh()
+    End Sub
+
     Private Sub PictureBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox1.Click
         If out IsNot Nothing Then out.RealiseClick(e)
     End Sub
@@ -319,6 +353,12 @@ Public Class Form1
         Dim Right As Single = PageSet.PrintableArea.Right
         Dim Bottom As Single = PageSet.PrintableArea.Bottom
         Dim Top As Single = PageSet.PrintableArea.Top
+        ' A printer that gives no printable area (Mono's is always empty) has no hard margins: the
+        ' whole paper, in the same hundredths of an inch, is printable.
+        If PageSet.PrintableArea.IsEmpty Then
+            Right = PageSet.PaperSize.Width
+            Bottom = PageSet.PaperSize.Height
+        End If
         PageSet = Nothing
         Dim MyBrush As New SolidBrush(Color.FromArgb(50, 200, 0, 200))
         Dim MyGraphics As Graphics = e.Graphics

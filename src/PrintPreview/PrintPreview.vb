@@ -19,9 +19,17 @@ Partial Public Class PrintPreview
         Dim fieldtoolStrip1 As FieldInfo
 
         Dim t As Type = GetType(PrintPreviewDialog)
-        ' The field is private to PrintPreviewDialog; if it is not found, GetField returns Nothing
-        ' and the next line throws.
+        ' The field is private to .NET's PrintPreviewDialog.
         fieldToolStripInfo = t.GetField("toolStrip1", BindingFlags.Instance Or BindingFlags.NonPublic)
+
+        ' Mono's dialog has no such field: its first control is a ToolBar whose first button prints,
+        ' and its page box is the field pageUpDown.
+        If fieldToolStripInfo Is Nothing Then
+            Dim toolBar As ToolBar = CType(Controls(0), ToolBar)
+            AddHandler toolBar.ButtonClick, Sub(sender, e) If e.Button Is toolBar.Buttons(0) Then PrintPreview_Click(sender, e)
+            nudPageCounter = CType(t.GetField("pageUpDown", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Me), NumericUpDown)
+            Exit Sub
+        End If
 
         ' ToolStrip that contains button like next page, previews page, etc...
         Dim toolStrip As ToolStrip = CType(fieldToolStripInfo.GetValue(Me), ToolStrip)
@@ -63,6 +71,9 @@ Partial Public Class PrintPreview
         If PrintDialog1.ShowDialog() = DialogResult.OK Then
             ' Document must already be set or this throws; Cancel prints nothing.
             Document.PrinterSettings = PrintDialog1.PrinterSettings
+            ' Mono's preview leaves its own preview controller on the document: print through the
+            ' standard one with its status dialog, .NET's default.
+            Document.PrintController = New PrintControllerWithStatusDialog(New Printing.StandardPrintController)
             Document.Print()
         End If
     End Sub
