@@ -51,9 +51,8 @@ Public Class ListesTests
     <Test>
     Public Sub InitDataset_rend_les_lignes_de_la_requete()
         Ecran.EcrireBase("deux", "Corte", "2B096", "Bastia", "2B033")
-        Dim ds As DataSet = InitDataset("SELECT Nom FROM Commune WHERE Insee = '2B033';", "deux")
-        Assert.AreEqual(1, ds.Tables(0).Rows.Count)
-        Assert.AreEqual("Bastia", ds.Tables(0).Rows(0)("Nom"))
+        Dim ds As DataSet = InitDataset("SELECT Nom FROM Commune ORDER BY Nom;", "deux")
+        CollectionAssert.AreEqual({"Bastia", "Corte"}, ds.Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) r("Nom")))
     End Sub
 
     <Test>
