@@ -72,15 +72,19 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Loads the bitmap of page N and shows it as Button3 shows the first page.
+    ''' Loads the bitmap of page N and shows it at scale 1 from its top-left.
     ''' </summary>
     Private Sub AffichePage(ByVal N As Integer)
         Position = N
+        ' Only the bitmap of the page shown is loaded.
         ListePage.Item(Position).Im = New Bitmap(ListePage.Item(Position).NomFichier)
         rectim.Width = ListePage.Item(Position).Im.Width
         rectim.Height = ListePage.Item(Position).Im.Height
+        ' The extra 10 leaves a margin past the page edge.
         VScrollBar1.Maximum = rectim.Height + 10
         HScrollBar1.Maximum = rectim.Width + 10
+        ' Runs after the maximums are set, because it resets the thumbs to 0 and the scale to 1 to
+        ' match the native size just stored in rectim.
         InitGraph()
         PictureBox1.Refresh()
     End Sub
@@ -214,18 +218,7 @@ Public Class Form1
             a.NomFichier = counter.Item(k)
             ListePage.Add(a)
         Next
-        Position = 0
-        ' Only the first page's bitmap is loaded here.
-        ListePage.Item(Position).Im = New Bitmap(ListePage.Item(Position).NomFichier)
-        rectim.Width = ListePage.Item(Position).Im.Width
-        rectim.Height = ListePage.Item(Position).Im.Height
-        ' The extra 10 leaves a margin past the page edge.
-        VScrollBar1.Maximum = rectim.Height + 10
-        HScrollBar1.Maximum = rectim.Width + 10
-        ' Runs after the maximums are set, because it resets the thumbs to 0 and the scale to 1 to
-        ' match the native size just stored in rectim.
-        InitGraph()
-        PictureBox1.Refresh()
+        AffichePage(0)
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
@@ -255,14 +248,7 @@ Public Class Form1
             a.NomFichier = counter.Item(k)
             ListePage.Add(a)
         Next
-        Position = 0
-        ListePage.Item(Position).Im = New Bitmap(ListePage.Item(Position).NomFichier)
-        rectim.Width = ListePage.Item(Position).Im.Width
-        rectim.Height = ListePage.Item(Position).Im.Height
-        VScrollBar1.Maximum = rectim.Height + 10
-        HScrollBar1.Maximum = rectim.Width + 10
-        InitGraph()
-        PictureBox1.Refresh()
+        AffichePage(0)
     End Sub
 
     Private Sub InitGraph()
@@ -300,14 +286,7 @@ Public Class Form1
         a.NomFichier = counter.Item(0)
         ListePage.Add(a)
 
-        Position = 0
-        ListePage.Item(Position).Im = New Bitmap(ListePage.Item(Position).NomFichier)
-        rectim.Width = ListePage.Item(Position).Im.Width
-        rectim.Height = ListePage.Item(Position).Im.Height
-        VScrollBar1.Maximum = rectim.Height + 10
-        HScrollBar1.Maximum = rectim.Width + 10
-        InitGraph()
-        PictureBox1.Refresh()
+        AffichePage(0)
     End Sub
 
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
