@@ -209,6 +209,8 @@ Public Class Form1
         ' The section name is uppercased before it goes into the file pattern.
         counter = My.Computer.FileSystem.GetFiles(Chemin, _
                               FileIO.SearchOption.SearchTopLevelOnly, "2B_247_00*_ES_0" + NomSection.ToUpper + "*.tif")
+        ' Windows lists a folder in name order, Mono in the file system's own: the pages go first to last.
+        counter = counter.OrderBy(Function(n) n, StringComparer.Ordinal).ToList().AsReadOnly()
 
         ListePage = New ListeMatrice
         Dim a As Matrice
@@ -239,6 +241,8 @@ Public Class Form1
 
         counter = My.Computer.FileSystem.GetFiles(Chemin, _
                                      FileIO.SearchOption.SearchTopLevelOnly, NomSection)
+        ' Windows lists a folder in name order, Mono in the file system's own: the pages go first to last.
+        counter = counter.OrderBy(Function(n) n, StringComparer.Ordinal).ToList().AsReadOnly()
 
         ListePage = New ListeMatrice
         Dim a As Matrice
@@ -326,6 +330,11 @@ Public Class Form1
     End Sub
 
     Private Sub PrintDocument1_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
+        If ListePage Is Nothing Then Exit Sub
+        If ListePage.Count = 0 Then
+            Position = -1
+            Exit Sub
+        End If
         Dim PageSet As PageSettings
         PageSet = PrintDocument1.PrinterSettings.DefaultPageSettings
         Dim Left As Single = PageSet.PrintableArea.Left
@@ -358,13 +367,6 @@ Public Class Form1
         ' makes 2400 px fill 800.
         rectim.Width = ListePage.Item(Position).Im.Width * echelleimp / echelleresol      ' Width compris entre Left et Right
         rectim.Height = ListePage.Item(Position).Im.Height * echelleimp / echelleresol
-
-
-        If ListePage Is Nothing Then Exit Sub
-        If ListePage.Count = 0 Then
-            Position = -1
-            Exit Sub
-        End If
 
         MyGraphics.DrawImage(ListePage.Item(Position).Im, rectim)
 

@@ -16,9 +16,11 @@ Public Class Ecran
         Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "cadastre-" + Guid.NewGuid().ToString())).FullName
         EcrireBase("communes", "Pietralba", "2B247", "Bastia", "2B033", "Corte", "2B096")
         Directory.CreateDirectory(Dossier)
-        ' Each page has its own width, so rectim.Width tells which one is shown.
-        EcrirePage("2B_247_001_ES_0A_01.tif", 500)
-        EcrirePage("2B_247_001_ES_0A_02.tif", 520)
+        ' Each page has its own width, so rectim.Width tells which one is shown. Section A's pages
+        ' are written last name first: the folder does not list them in name order.
+        For i = 5 To 1 Step -1
+            EcrirePage("2B_247_001_ES_0A_0" & i & ".tif", 480 + 20 * i)
+        Next
         Dim groupes() As String = {"AB", "CD", "EF", "GL", "MP", "QS", "TZ"}
         For i = 0 To groupes.Length - 1
             EcrirePage("2B_247_002_AB_" + groupes(i) + "_01.tif", 200 + 10 * i)

@@ -57,12 +57,13 @@ Public Class VisionneuseTests
         Defile(f.HScrollBar1, 60)
         f.Button7.PerformClick()
         Assert.AreEqual({520, 1, 0, 0}, {f.rectim.Width, f.echelle, f.rectim.X, f.HScrollBar1.Value})
-        f.Button7.PerformClick()
-        Assert.AreEqual(520, f.rectim.Width)
-        f.Button6.PerformClick()
-        Assert.AreEqual(500, f.rectim.Width)
-        f.Button6.PerformClick()
-        Assert.AreEqual(500, f.rectim.Width)
+        Dim largeurs As New List(Of Single)
+        For Each bouton In {f.Button7, f.Button7, f.Button7, f.Button7, f.Button6, f.Button6, f.Button6, f.Button6, f.Button6}
+            bouton.PerformClick()
+            largeurs.Add(f.rectim.Width)
+        Next
+        ' Name order, first to last, and no step past either end.
+        Assert.AreEqual({540, 560, 580, 580, 560, 540, 520, 500, 500}, largeurs)
     End Sub
 
     <Test>
