@@ -109,6 +109,8 @@ Public Class ClassGeodib
         ' The bound is the last index, so this holds exactly nbBytes elements.
         Dim arrayPixelData(nbBytes - 1) As Byte
         System.Runtime.InteropServices.Marshal.Copy(ptrPixel, arrayPixelData, 0, nbBytes)
+        bmpTest.UnlockBits(bmpdata)
+        bmpTest.Dispose()
 
     End Sub
 End Class

@@ -123,6 +123,7 @@ Public Class Form1
             aRect.Width = Lignes(N).Width * echelle
             MyGraphics.FillRectangle(MyBrush, aRect)
         Next
+        MyBrush.Dispose()
     End Sub
 
 
@@ -212,6 +213,7 @@ Public Class Form1
         ' Windows lists a folder in name order, Mono in the file system's own: the pages go first to last.
         counter = counter.OrderBy(Function(n) n, StringComparer.Ordinal).ToList().AsReadOnly()
 
+        If ListePage IsNot Nothing Then ListePage.clear()
         ListePage = New ListeMatrice
         Dim a As Matrice
         For k = 0 To counter.Count - 1
@@ -244,6 +246,7 @@ Public Class Form1
         ' Windows lists a folder in name order, Mono in the file system's own: the pages go first to last.
         counter = counter.OrderBy(Function(n) n, StringComparer.Ordinal).ToList().AsReadOnly()
 
+        If ListePage IsNot Nothing Then ListePage.clear()
         ListePage = New ListeMatrice
         Dim a As Matrice
         For k = 0 To counter.Count - 1
@@ -279,6 +282,7 @@ Public Class Form1
 
         ' The list is replaced before the existence check, so a missing folio leaves an empty list
         ' and Paint draws nothing.
+        If ListePage IsNot Nothing Then ListePage.clear()
         ListePage = New ListeMatrice
         If counter.Count = 0 Then
             MsgBox("Ce folio n'existe pas", vbExclamation)
@@ -412,7 +416,9 @@ Public Class Form1
 
         Dim Geodib As New ClassGeodib
         ' Drawing on a CreateGraphics surface is erased by the next Refresh of the picture box.
-        Geodib.test(PictureBox1.CreateGraphics)
+        Using G As Graphics = PictureBox1.CreateGraphics
+            Geodib.test(G)
+        End Using
 
     End Sub
 End Class

@@ -224,7 +224,7 @@ Public Class GEODIB
     Public Const GFL_LOAD_FORCE_COLOR_MODEL As Integer = &H10
     Public Const GFL_LOAD_PREVIEW_NO_CANVAS_RESIZE As Integer = &H20
     Public Const GFL_LOAD_BINARY_AS_GREY As Integer = &H40
-    Public Const GFL_LOAD_ORIGINAL_COLORMODEL As Integer = &H40
+    Public Const GFL_LOAD_ORIGINAL_COLORMODEL As Integer = &H80
     Public Const GFL_LOAD_ONLY_FIRST_FRAME As Integer = &H100
     Public Const GFL_LOAD_ORIGINAL_DEPTH As Integer = &H200
     Public Const GFL_LOAD_METADATA As Integer = &H400
@@ -244,7 +244,11 @@ Public Class GEODIB
     ''' The name is passed as an ANSI string, whatever character set Auto would pick.
     ''' </summary>
     Private Declare Auto Function gflGetFormatIndexByName Lib "libgfl311.dll" Alias "gflGetFormatIndexByName" (<MarshalAs(UnmanagedType.LPStr)> ByVal Name As String) As Integer
-    Private Declare Auto Function gflGetFormatNameByIndex Lib "libgfl311.dll" Alias "gflGetFormatNameByIndex" (ByVal Index As Integer) As <MarshalAs(UnmanagedType.LPStr)> String
+    ''' <summary>
+    ''' The name belongs to the library: it comes back as a pointer, read with
+    ''' Marshal.PtrToStringAnsi, so that the marshaller does not free it. gflGetErrorString alike.
+    ''' </summary>
+    Private Declare Auto Function gflGetFormatNameByIndex Lib "libgfl311.dll" Alias "gflGetFormatNameByIndex" (ByVal Index As Integer) As IntPtr
 
     Private Declare Function gflLoadBitmap Lib "libgfl311.dll" (ByVal filename As String, ByRef BITMAP As Integer, ByRef params As GFL_LOAD_PARAMS, ByRef t As GFL_FILE_INFORMATION) As Integer
 
@@ -254,7 +258,7 @@ Public Class GEODIB
 
     Private Declare Sub gflGetDefaultSaveParams Lib "libgfl311.dll" (ByRef params As GFL_SAVE_PARAMS)
 
-    Private Declare Sub gflFreeBitmapData Lib "libgfl311.dll" (ByRef BITMAP As IntPtr)
+    Private Declare Sub gflFreeBitmapData Lib "libgfl311.dll" (ByVal BITMAP As IntPtr)
 
     Private Declare Function gflSaveBitmap Lib "libgfl311.dll" (ByVal filename As String, ByVal BITMAP As GFL_BITMAP, ByRef params As GFL_SAVE_PARAMS) As Integer
 
@@ -274,7 +278,7 @@ Public Class GEODIB
 
     Public Declare Sub gflEnableLZW Lib "libgfl311.dll" (ByVal Enable As Byte)
 
-    Public Declare Sub gflSetPluginsPathname Lib "libgfl311.dll" (ByRef Path As String)
+    Public Declare Sub gflSetPluginsPathname Lib "libgfl311.dll" (ByVal Path As String)
 
     Public Declare Function gflFormatIsSupported Lib "libgfl311.dll" (ByVal Name As String) As Byte
 
@@ -298,7 +302,7 @@ Public Class GEODIB
 
     Public Declare Function gflGetFormatInformationByIndex Lib "libgfl311.dll" (ByVal Index As Integer, ByRef info As GFL_FORMAT_INFORMATION) As Integer
 
-    Public Declare Function gflGetErrorString Lib "libgfl311.dll" (ByVal Error1 As Integer) As String
+    Public Declare Function gflGetErrorString Lib "libgfl311.dll" (ByVal Error1 As Integer) As IntPtr
 
     Public Declare Function gflGetLabelForColorModel Lib "libgfl311.dll" (ByVal color_model As Integer) As Integer
 
@@ -610,7 +614,9 @@ Public Class GEODIB
         ' Modifie les options à notre valeur
         ' GFL_LOAD_SKIP_ALPHA = le canal alpha (transparence) est ignoré
         ' GFL_LOAD_BY_EXTENSION_ONLY = le format est reconnu uniquement par l'extension du fichier
-        Params.Flags = GFL_LOAD_SKIP_ALPHA Or GFL_LOAD_BY_EXTENSION_ONLY
+        ' GFL_LOAD_FORCE_COLOR_MODEL = a colour image is loaded in ColorModel, 64 (GFL_BGR) below,
+        ' the byte order of a DIB; without this flag the library ignores ColorModel
+        Params.Flags = GFL_LOAD_SKIP_ALPHA Or GFL_LOAD_BY_EXTENSION_ONLY Or GFL_LOAD_FORCE_COLOR_MODEL
         Params.FormatIndex = -1 ' -1 indique que le format sera détecté en fonction du nom du fichier
         ' A DIB with a positive biHeight, as extGetDIBFromBitmap builds it, is read bottom row
         ' first, so the library must lay out the rows from the bottom.
@@ -624,6 +630,13 @@ Public Class GEODIB
         ' example, "C:\img\" + "a" + "." + "jpg" gives "C:\img\a.jpg".
         chemin = mChemin + mNomFichier + "." + mExtention
         res = GEODIB.gflLoadBitmap(chemin, ptr, Params, fileInfo)
+        ' A file that is missing or unreadable leaves no bitmap at ptr: the library's message is
+        ' raised instead.
+        If res <> GFL_ERROR.GFL_NO_ERROR Then
+            Dim message As String = chemin + " : " + Marshal.PtrToStringAnsi(gflGetErrorString(res))
+            GEODIB.gflLibraryExit()
+            Throw New IOException(message)
+        End If
         If GFL Is Nothing Then GFL = New GFL_BITMAP
         ' GFL receives a copy of the native bitmap's fields, but its Data and ColorMap members
         ' still point into memory the library owns at ptr.
@@ -676,11 +689,10 @@ Public Class GEODIB
     ''' load time.
     ''' </summary>
     Public Sub LibereImage()
-        Dim tmp As Int32 = ptr
         ' Initialisation de la librairie
         GEODIB.gflLibraryInit()
         ' Libération des datas du bitmap
-        GEODIB.gflFreeBitmapData(tmp)
+        GEODIB.gflFreeBitmapData(ptr)
         ' libération de la DLL
         GEODIB.gflLibraryExit()
     End Sub
@@ -925,8 +937,8 @@ Public Class GEODIB
         Dim Status As Integer
         ' Number of extensions for this format
         Dim NumberOfExtension As Integer
-        ' Extension list
-        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=8)> Dim Extension() As String
+        ' Extension list: 16 slots of 8 ANSI characters each, padded with zeros
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=16 * 8)> Dim Extension() As Byte
     End Structure
 
 End Class

@@ -77,7 +77,12 @@ Public Class ListeCommune
         da.SelectCommand = cmd
 
         ds = New DataSet
-        da.Fill(ds)
+        Try
+            da.Fill(ds)
+        Catch
+            Deconnect()
+            Throw
+        End Try
 
         ' Both lists are emptied only after Fill has returned, so a failing query leaves the
         ' previous contents in place.

@@ -40,9 +40,12 @@ Module ModuleGeneral
         Connect(nomcomplet)
         Dim da As New OleDbDataAdapter(sql1, Cnn)
         Dim ds As New DataSet
-        da.Fill(ds)
-        InitDataset = ds
-        Deconnect()
+        Try
+            da.Fill(ds)
+            InitDataset = ds
+        Finally
+            Deconnect()
+        End Try
     End Function
 
 End Module

@@ -47,9 +47,9 @@ Public Class Stabilo
                 P2.Y = e.Y
                 Firstclick = True
 
-                ' Width and height are P2 minus P1, so they are negative when the second click
-                ' lies left of or above the first.
-                Dim zone As Rectangle = New Rectangle(P1.X, P1.Y, P2.X - P1.X, P2.Y - P1.Y)
+                ' The two clicks are opposite corners in either order; the zone runs from the
+                ' smaller to the larger coordinate, so its width and height are never negative.
+                Dim zone As Rectangle = Rectangle.FromLTRB(Math.Min(P1.X, P2.X), Math.Min(P1.Y, P2.Y), Math.Max(P1.X, P2.X), Math.Max(P1.Y, P2.Y))
 
                 'Dessine le dernier segment de la ligne
                 G.FillRectangle(Brush, zone)
@@ -69,8 +69,10 @@ Public Class Stabilo
             End If
         End If
 
+        Brush.Dispose()
+
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Finalize()
+            G.Dispose()
             Chk.Checked = False
         End If
 

@@ -16,13 +16,13 @@ Public Class ListeMatrice
     End Function
 
     ''' <summary>
-    ''' Disposes each bitmap before emptying the list, so images taken from it must not be used
-    ''' afterwards; every entry must hold a bitmap.
+    ''' Disposes each loaded bitmap before emptying the list, so images taken from it must not be
+    ''' used afterwards; an entry whose page was never shown holds none.
     ''' </summary>
     Public Sub clear()
         Dim i As Integer
         For i = 0 To m_col.Count - 1
-            m_col.Item(i).Im.Dispose()
+            If m_col.Item(i).Im IsNot Nothing Then m_col.Item(i).Im.Dispose()
         Next
         m_col.Clear()
     End Sub

@@ -119,6 +119,11 @@ Public Class VisionneuseTests
         Dim surligne As Color = Ecran.Pixel(f, 320, 220)
         Assert.That(surligne.G < 230 AndAlso surligne.R > 230, "highlight drawn at the current zoom and offset")
         Assert.AreEqual(Color.White.ToArgb(), Ecran.Pixel(f, 290, 220).ToArgb())
+        ' A second click up and left of the first marks the same kind of zone.
+        Ecran.Evenement(f.PictureBox1, "OnClick", New MouseEventArgs(MouseButtons.Left, 1, 400, 280, 0))
+        Ecran.Evenement(f.PictureBox1, "OnClick", New MouseEventArgs(MouseButtons.Left, 1, 380, 260, 0))
+        Assert.AreEqual(New Rectangle(240, 130, 10, 10), f.Lignes(1))
+        Assert.That(Ecran.Pixel(f, 390, 270).G < 230, "highlight drawn from the later corner too")
         Ecran.Evenement(f.PictureBox1, "OnClick", New MouseEventArgs(MouseButtons.Right, 1, 10, 10, 0))
         Assert.IsFalse(f.CheckBox1.Checked)
     End Sub
