@@ -76,8 +76,8 @@ Public Class Form1
     ''' </summary>
     Private Sub AffichePage(ByVal N As Integer)
         Position = N
-        ' Only the bitmap of the page shown is loaded.
-        ListePage.Item(Position).Im = New Bitmap(ListePage.Item(Position).NomFichier)
+        ' A page's bitmap is read the first time it is shown, and kept until the list is cleared.
+        If ListePage.Item(Position).Im Is Nothing Then ListePage.Item(Position).Im = New Bitmap(ListePage.Item(Position).NomFichier)
         rectim.Width = ListePage.Item(Position).Im.Width
         rectim.Height = ListePage.Item(Position).Im.Height
         ' The extra 10 leaves a margin past the page edge.
@@ -384,6 +384,7 @@ Public Class Form1
             aRect.Width = Lignes(N).Width * echelleimp / echelleresol
             MyGraphics.FillRectangle(MyBrush, aRect)
         Next
+        MyBrush.Dispose()
 
     End Sub
 
