@@ -48,20 +48,16 @@ Public Class GEODIB
     Public Const GFL_IPTC_PROGRAM As Integer = 65
     Public Const GFL_IPTC_KEYWORDS As Integer = 25
     Public Const GFL_IPTC_SUPCATEGORIES As Integer = 20
-    ''' <summary>
-    ''' The tags are stored as text in VB hex notation, so they need converting before being passed
-    ''' as an Integer tag. For example, CInt("&amp;H010F") gives 271.
-    ''' </summary>
-    Public Const GFL_EXIF_MAKER As String = "&H010F"
-    Public Const GFL_EXIF_MODEL As String = "&H0110"
-    Public Const GFL_EXIF_ORIENTATION As String = "&H0112"
-    Public Const GFL_EXIF_EXPOSURETIME As String = "&H829A"
-    Public Const GFL_EXIF_FNUMBER As String = "&H829D"
-    Public Const GFL_EXIF_DATETIME_ORIGINAL As String = "&H9003"
-    Public Const GFL_EXIF_SHUTTERSPEED As String = "&H9201"
-    Public Const GFL_EXIF_APERTURE As String = "&H9202"
-    Public Const GFL_EXIF_MAXAPERTURE As String = "&H9205"
-    Public Const GFL_EXIF_FOCALLENGTH As String = "&H920A"
+    Public Const GFL_EXIF_MAKER As Integer = &H010F
+    Public Const GFL_EXIF_MODEL As Integer = &H0110
+    Public Const GFL_EXIF_ORIENTATION As Integer = &H0112
+    Public Const GFL_EXIF_EXPOSURETIME As Integer = &H829A
+    Public Const GFL_EXIF_FNUMBER As Integer = &H829D
+    Public Const GFL_EXIF_DATETIME_ORIGINAL As Integer = &H9003
+    Public Const GFL_EXIF_SHUTTERSPEED As Integer = &H9201
+    Public Const GFL_EXIF_APERTURE As Integer = &H9202
+    Public Const GFL_EXIF_MAXAPERTURE As Integer = &H9205
+    Public Const GFL_EXIF_FOCALLENGTH As Integer = &H920A
 
     ''' <summary>
     ''' Values count up from 0 in the order listed.
@@ -128,8 +124,7 @@ Public Class GEODIB
     End Enum
 
     ''' <summary>
-    ''' Each type is a distinct bit. The numeric Case labels in extGetDIBFromBitmap (4, 1 and 2) are
-    ''' GFL_COLORS, GFL_BINARY and GFL_GREY.
+    ''' Each type is a distinct bit.
     ''' </summary>
     Public Enum GFL_BITMAP_TYPE As Integer
         GFL_BINARY = &H1
@@ -516,7 +511,7 @@ Public Class GEODIB
         bminfo.bmiHeader.biWidth = GFL.Width
         bminfo.bmiHeader.biHeight = GFL.Height
         bminfo.bmiHeader.biPlanes = 1
-        bminfo.bmiHeader.biCompression = 0 'BI_RGB
+        bminfo.bmiHeader.biCompression = BI_RGB
         bminfo.bmiHeader.biClrImportant = 0
         If GFL.Xdpi = GFL.Ydpi Then
             If GFL.Xdpi <> 0 Then
@@ -536,15 +531,15 @@ Public Class GEODIB
             bminfo.bmiHeader.biYPelsPerMeter = CInt((GFL.Ydpi) / 25.4 * 1000)
         End If
         Select Case GFL.Type
-            Case GeoDib.GFL_BITMAP_TYPE.GFL_BINARY ' image 1 bit
+            Case GFL_BITMAP_TYPE.GFL_BINARY ' image 1 bit
                 bminfo.bmiHeader.biBitCount = 1
                 bminfo.bmiHeader.biSizeImage = byteperscanline(GFL.Width, 1) * GFL.Height
                 bminfo.bmiHeader.biClrUsed = 2
-            Case GeoDib.GFL_BITMAP_TYPE.GFL_GREY, GeoDib.GFL_BITMAP_TYPE.GFL_COLORS
+            Case GFL_BITMAP_TYPE.GFL_GREY, GFL_BITMAP_TYPE.GFL_COLORS
                 bminfo.bmiHeader.biBitCount = 8
                 bminfo.bmiHeader.biSizeImage = byteperscanline(GFL.Width, 8) * GFL.Height
                 bminfo.bmiHeader.biClrUsed = 0
-            Case GeoDib.GFL_BITMAP_TYPE.GFL_BGR, GeoDib.GFL_BITMAP_TYPE.GFL_RGB
+            Case GFL_BITMAP_TYPE.GFL_BGR, GFL_BITMAP_TYPE.GFL_RGB
                 bminfo.bmiHeader.biBitCount = 24
                 bminfo.bmiHeader.biSizeImage = byteperscanline(GFL.Width, 24) * GFL.Height
                 bminfo.bmiHeader.biClrUsed = 0
@@ -552,9 +547,9 @@ Public Class GEODIB
         End Select
 
         Select Case GFL.Type
-            ' Value 4 is GFL_COLORS. The colour map is read as three 256-byte planes: red at
-            ' offset 0, green at 256 and blue at 512.
-            Case 4 'Indexed or Black Withe color
+            ' The colour map is read as three 256-byte planes: red at offset 0, green at 256 and
+            ' blue at 512.
+            Case GFL_BITMAP_TYPE.GFL_COLORS 'Indexed or Black Withe color
                 Marshal.Copy(GFL.ColorMap, ColorMap.Red, 0, 256)
                 Marshal.Copy(GFL.ColorMap + 256, ColorMap.Green, 0, 256)
                 Marshal.Copy(GFL.ColorMap + 512, ColorMap.Blue, 0, 256)
@@ -566,9 +561,8 @@ Public Class GEODIB
                     bminfo.bmiColors(i).rgbRed = ColorMap.Red(i)
                 Next i
 
-            ' Value 1 is GFL_BINARY. Index 0 is black and index 1 is white, which matches
-            ' biClrUsed = 2 set above.
-            Case 1
+            ' Index 0 is black and index 1 is white, which matches biClrUsed = 2 set above.
+            Case GFL_BITMAP_TYPE.GFL_BINARY
                 ReDim bminfo.bmiColors(255)
                 bminfo.bmiColors(0).rgbBlue = 0
                 bminfo.bmiColors(0).rgbGreen = 0
@@ -577,9 +571,9 @@ Public Class GEODIB
                 bminfo.bmiColors(1).rgbGreen = 255
                 bminfo.bmiColors(1).rgbRed = 255
 
-            ' Value 2 is GFL_GREY. Each index maps to the grey of the same level, so pixel value
-            ' 128 shows as RGB(128,128,128).
-            Case 2 'gris sur 8 bits
+            ' Each index maps to the grey of the same level, so pixel value 128 shows as
+            ' RGB(128,128,128).
+            Case GFL_BITMAP_TYPE.GFL_GREY 'gris sur 8 bits
                 ReDim bminfo.bmiColors(255)
                 For i As Integer = 0 To 255
                     bminfo.bmiColors(i).rgbBlue = CByte(i)
@@ -614,14 +608,14 @@ Public Class GEODIB
         ' Modifie les options à notre valeur
         ' GFL_LOAD_SKIP_ALPHA = le canal alpha (transparence) est ignoré
         ' GFL_LOAD_BY_EXTENSION_ONLY = le format est reconnu uniquement par l'extension du fichier
-        ' GFL_LOAD_FORCE_COLOR_MODEL = a colour image is loaded in ColorModel, 64 (GFL_BGR) below,
-        ' the byte order of a DIB; without this flag the library ignores ColorModel
+        ' GFL_LOAD_FORCE_COLOR_MODEL = a colour image is loaded in ColorModel, GFL_BGR below, the
+        ' byte order of a DIB; without this flag the library ignores ColorModel
         Params.Flags = GFL_LOAD_SKIP_ALPHA Or GFL_LOAD_BY_EXTENSION_ONLY Or GFL_LOAD_FORCE_COLOR_MODEL
         Params.FormatIndex = -1 ' -1 indique que le format sera détecté en fonction du nom du fichier
         ' A DIB with a positive biHeight, as extGetDIBFromBitmap builds it, is read bottom row
         ' first, so the library must lay out the rows from the bottom.
         Params.Origin = GFL_ORIGIN.GFL_BOTTOM_LEFT 'permet que l'image sera correctement affichée
-        Params.ColorModel = 64
+        Params.ColorModel = GFL_BITMAP_TYPE.GFL_BGR
         ' This 4-byte row padding matches the padding that byteperscanline assumes for
         ' biSizeImage, so GFL.Data can be passed to StretchDIBits without copying rows.
         Params.LinePadding = 4 '  comme les scanlines sont toutes alignées sur 4 octets, il est toujours possible de les afficher avec la fonction API StretchDIBits
@@ -711,12 +705,11 @@ Public Class GEODIB
         SetMapMode(hdc, 1)
 
         If (dibinfo.bmiHeader.biBitCount = 1) Then
-            ' Mode 1 matches STRETCH_ANDSCANS, which keeps black pixels when a 1-bit image is
-            ' shrunk. Mode 3 matches STRETCH_DELETESCANS, which drops whole rows and columns for
-            ' other depths.
-            oldmode = SetStretchBltMode(hdc, 1)
+            ' STRETCH_ANDSCANS keeps black pixels when a 1-bit image is shrunk.
+            ' STRETCH_DELETESCANS drops whole rows and columns for other depths.
+            oldmode = SetStretchBltMode(hdc, STRETCH_ANDSCANS)
         Else
-            oldmode = SetStretchBltMode(hdc, 3)
+            oldmode = SetStretchBltMode(hdc, STRETCH_DELETESCANS)
         End If
 
         ' Width / 10 is a floating division rounded to the nearest even integer when converted, so
