@@ -16,7 +16,7 @@ Partial Public Class PrintPreview
 
         ' Toostrip that contains buttons like print , zoom, etc...
         Dim fieldToolStripInfo As FieldInfo
-        Dim fieldtoolStrip1 As FieldInfo
+        Dim fieldPageCounterInfo As FieldInfo
 
         Dim t As Type = GetType(PrintPreviewDialog)
         ' The field is private to .NET's PrintPreviewDialog.
@@ -42,7 +42,6 @@ Partial Public Class PrintPreview
 
         ' Create a new print button
         btnPrint = New ToolStripButton
-        ' Inserted at index 0, it takes the hidden button's place, so Items(0) then refers to it.
         btnPrint.ToolTipText = btnOldPrint.ToolTipText
 
         btnPrint.ImageIndex = 0
@@ -51,13 +50,12 @@ Partial Public Class PrintPreview
         toolStrip.Items.Insert(0, btnPrint)
 
         ' Add the event handler to the the new print button
-        AddHandler CType(toolStrip.Items(0), ToolStripButton).Click, AddressOf PrintPreview_Click
+        AddHandler btnPrint.Click, AddressOf PrintPreview_Click
 
         ' Gain access to page counter, so you can update it
-        fieldtoolStrip1 = t.GetField("pageCounter", System.Reflection.BindingFlags.NonPublic Or _
-        System.Reflection.BindingFlags.Instance)
+        fieldPageCounterInfo = t.GetField("pageCounter", BindingFlags.Instance Or BindingFlags.NonPublic)
         ' Kept so the displayed page number can be updated.
-        nudPageCounter = CType(fieldtoolStrip1.GetValue(Me), NumericUpDown)
+        nudPageCounter = CType(fieldPageCounterInfo.GetValue(Me), NumericUpDown)
     End Sub
 
     Public Sub PrintPreview_Click(ByVal sender As Object, ByVal e As EventArgs)
