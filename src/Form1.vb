@@ -15,7 +15,7 @@ Public Class Form1
     Dim MyMatrix As Matrix
     Dim Origine As PointF               ' Origine courante
     Dim Chemin As String
-    Dim counter As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
+    Dim Fichiers As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
     ''' <summary>
     ''' Rebuilt on each section, table or folio request; Position indexes into it and is set to -1
     ''' by Paint when it is empty.
@@ -208,18 +208,18 @@ Public Class Form1
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Dim NomSection As String = InputBox("Nom section ?")
         ' The section name is uppercased before it goes into the file pattern.
-        counter = My.Computer.FileSystem.GetFiles(Chemin, _
+        Fichiers = My.Computer.FileSystem.GetFiles(Chemin, _
                               FileIO.SearchOption.SearchTopLevelOnly, "2B_247_00*_ES_0" + NomSection.ToUpper + "*.tif")
         ' Windows lists a folder in name order, Mono in the file system's own: the pages go first to last.
-        counter = counter.OrderBy(Function(n) n, StringComparer.Ordinal).ToList().AsReadOnly()
+        Fichiers = Fichiers.OrderBy(Function(n) n, StringComparer.Ordinal).ToList().AsReadOnly()
 
         If ListePage IsNot Nothing Then ListePage.clear()
         ListePage = New ListeMatrice
         Dim a As Matrice
-        For k = 0 To counter.Count - 1
+        For k = 0 To Fichiers.Count - 1
             a = New Matrice
             a.Chemin = Chemin
-            a.NomFichier = counter.Item(k)
+            a.NomFichier = Fichiers.Item(k)
             ListePage.Add(a)
         Next
         AffichePage(0)
@@ -227,32 +227,32 @@ Public Class Form1
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         Dim Lettre As String = InputBox("Première lettre du nom ?")
-        Dim NomSection As String = "2B_247_0**_AB_"
+        Dim Motif As String = "2B_247_0**_AB_"
         Select Case Lettre.ToUpper
             ' A single letter is expected; input matching no range adds no group suffix to the
             ' pattern.
-            Case "A" To "B" : NomSection += "AB"
-            Case "C" To "D" : NomSection += "CD"
-            Case "E" To "F" : NomSection += "EF"
-            Case "G" To "L" : NomSection += "GL"
-            Case "M" To "P" : NomSection += "MP"
-            Case "Q" To "S" : NomSection += "QS"
-            Case "T" To "Z" : NomSection += "TZ"
+            Case "A" To "B" : Motif += "AB"
+            Case "C" To "D" : Motif += "CD"
+            Case "E" To "F" : Motif += "EF"
+            Case "G" To "L" : Motif += "GL"
+            Case "M" To "P" : Motif += "MP"
+            Case "Q" To "S" : Motif += "QS"
+            Case "T" To "Z" : Motif += "TZ"
         End Select
-        NomSection += "*.tif"
+        Motif += "*.tif"
 
-        counter = My.Computer.FileSystem.GetFiles(Chemin, _
-                                     FileIO.SearchOption.SearchTopLevelOnly, NomSection)
+        Fichiers = My.Computer.FileSystem.GetFiles(Chemin, _
+                                     FileIO.SearchOption.SearchTopLevelOnly, Motif)
         ' Windows lists a folder in name order, Mono in the file system's own: the pages go first to last.
-        counter = counter.OrderBy(Function(n) n, StringComparer.Ordinal).ToList().AsReadOnly()
+        Fichiers = Fichiers.OrderBy(Function(n) n, StringComparer.Ordinal).ToList().AsReadOnly()
 
         If ListePage IsNot Nothing Then ListePage.clear()
         ListePage = New ListeMatrice
         Dim a As Matrice
-        For k = 0 To counter.Count - 1
+        For k = 0 To Fichiers.Count - 1
             a = New Matrice
             a.Chemin = Chemin
-            a.NomFichier = counter.Item(k)
+            a.NomFichier = Fichiers.Item(k)
             ListePage.Add(a)
         Next
         AffichePage(0)
@@ -277,21 +277,21 @@ Public Class Form1
         ' "12" becomes "0012"; non-numeric input gives "0000".
         NumFolio = Format(Val(NumFolio), "0000")
 
-        Dim NomSection As String = "2B_247_0**_FB_00_0" + NumFolio + ".tif"
-        counter = My.Computer.FileSystem.GetFiles(Chemin, FileIO.SearchOption.SearchTopLevelOnly, NomSection)
+        Dim Motif As String = "2B_247_0**_FB_00_0" + NumFolio + ".tif"
+        Fichiers = My.Computer.FileSystem.GetFiles(Chemin, FileIO.SearchOption.SearchTopLevelOnly, Motif)
 
         ' The list is replaced before the existence check, so a missing folio leaves an empty list
         ' and Paint draws nothing.
         If ListePage IsNot Nothing Then ListePage.clear()
         ListePage = New ListeMatrice
-        If counter.Count = 0 Then
+        If Fichiers.Count = 0 Then
             MsgBox("Ce folio n'existe pas", vbExclamation)
             Exit Sub
         End If
         Dim a As Matrice
         a = New Matrice
         a.Chemin = Chemin
-        a.NomFichier = counter.Item(0)
+        a.NomFichier = Fichiers.Item(0)
         ListePage.Add(a)
 
         AffichePage(0)
@@ -319,8 +319,7 @@ Public Class Form1
 
     Private Sub Button8_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
         PrintPreview1.Document = PrintDocument1
-        Dim Result As DialogResult
-        Result = PrintPreview1.ShowDialog()
+        PrintPreview1.ShowDialog()
 
     End Sub
 
@@ -403,7 +402,6 @@ Public Class Form1
 
     Private Sub ComboBox1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectionChangeCommitted
 
-        ComActive = New Commune
         ' The combo index is used directly on BindingCommune, so both lists must stay in the same
         ' order.
         ComActive = listecom.BindingCommune.Item(ComboBox1.SelectedIndex)
