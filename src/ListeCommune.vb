@@ -42,9 +42,9 @@ Public Class ListeCommune
         End Try
     End Function
 
-    Default Public ReadOnly Property Item(ByVal Iindex As Integer) As Commune
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As Commune
         Get
-            Item = m_col(Iindex)
+            Item = m_col(Index)
         End Get
     End Property
 

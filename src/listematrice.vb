@@ -39,9 +39,9 @@ Public Class ListeMatrice
     End Function
 
 
-    Default Public ReadOnly Property Item(ByVal Iindex As Integer) As Matrice
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As Matrice
         Get
-            Item = m_col(Iindex)
+            Item = m_col(Index)
         End Get
     End Property
 
