@@ -245,7 +245,7 @@ Public Class GEODIB
     ''' </summary>
     Private Declare Auto Function gflGetFormatNameByIndex Lib "libgfl311.dll" Alias "gflGetFormatNameByIndex" (ByVal Index As Integer) As IntPtr
 
-    Private Declare Function gflLoadBitmap Lib "libgfl311.dll" (ByVal filename As String, ByRef BITMAP As Integer, ByRef params As GFL_LOAD_PARAMS, ByRef t As GFL_FILE_INFORMATION) As Integer
+    Private Declare Function gflLoadBitmap Lib "libgfl311.dll" (ByVal filename As String, ByRef BITMAP As Integer, ByRef params As GFL_LOAD_PARAMS, ByRef info As GFL_FILE_INFORMATION) As Integer
 
     Private Declare Function gflResize Lib "libgfl311.dll" Alias "gflResize" (ByVal src As IntPtr, ByRef Dst As GFL_BITMAP, ByVal Width As Integer, ByVal Height As Integer, ByVal method As UInteger, ByVal Flags As UInteger) As Integer
 
@@ -297,7 +297,7 @@ Public Class GEODIB
 
     Public Declare Function gflGetFormatInformationByIndex Lib "libgfl311.dll" (ByVal Index As Integer, ByRef info As GFL_FORMAT_INFORMATION) As Integer
 
-    Public Declare Function gflGetErrorString Lib "libgfl311.dll" (ByVal Error1 As Integer) As IntPtr
+    Public Declare Function gflGetErrorString Lib "libgfl311.dll" (ByVal ErrorCode As Integer) As IntPtr
 
     Public Declare Function gflGetLabelForColorModel Lib "libgfl311.dll" (ByVal color_model As Integer) As Integer
 
@@ -313,7 +313,7 @@ Public Class GEODIB
 
     Public Declare Function gflLoadPreviewFromHandle Lib "libgfl311.dll" (ByVal Handle As Integer, ByVal Width As Integer, ByVal Height As Integer, ByRef BITMAP As Integer, ByRef params As GFL_LOAD_PARAMS, ByRef info As GFL_FILE_INFORMATION) As Integer
 
-    Declare Function gflLoadBitmapFromHandle Lib "libgfl311.dll" (ByVal Handle As Integer, ByRef BITMAP As Integer, ByRef info As GFL_LOAD_PARAMS, ByRef p3 As GFL_FILE_INFORMATION) As Integer
+    Declare Function gflLoadBitmapFromHandle Lib "libgfl311.dll" (ByVal Handle As Integer, ByRef BITMAP As Integer, ByRef params As GFL_LOAD_PARAMS, ByRef info As GFL_FILE_INFORMATION) As Integer
 
     Public Declare Function gflFileCreate Lib "libgfl311.dll" (ByRef Handle As Integer, ByVal filename As String, ByVal image_count As Integer, ByRef params As GFL_SAVE_PARAMS) As Integer
 
@@ -435,16 +435,12 @@ Public Class GEODIB
         Select Case bitcount
             Case 1
                 byteperscanline = scanalign((pwidth + 7) \ 8)
-                Exit Select
             Case 4
                 byteperscanline = scanalign((pwidth + 1) \ 2)
-                Exit Select
             Case 8
                 byteperscanline = scanalign(pwidth)
-                Exit Select
             Case 24
                 byteperscanline = scanalign(pwidth * 3)
-                Exit Select
             Case 32
         End Select
     End Function
