@@ -22,12 +22,10 @@ Partial Public Class PrintPreview
         ' The field is private to .NET's PrintPreviewDialog.
         fieldToolStripInfo = t.GetField("toolStrip1", BindingFlags.Instance Or BindingFlags.NonPublic)
 
-        ' Mono's dialog has no such field: its first control is a ToolBar whose first button prints,
-        ' and its page box is the field pageUpDown.
+        ' Mono's dialog has no such field: its first control is a ToolBar whose first button prints.
         If fieldToolStripInfo Is Nothing Then
             Dim toolBar As ToolBar = CType(Controls(0), ToolBar)
             AddHandler toolBar.ButtonClick, Sub(sender, e) If e.Button Is toolBar.Buttons(0) Then PrintPreview_Click(sender, e)
-            nudPageCounter = CType(t.GetField("pageUpDown", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Me), NumericUpDown)
             Exit Sub
         End If
 
